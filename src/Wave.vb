@@ -1,0 +1,129 @@
+Public Class Wave
+    Public kd, k, L, C, Cg As Double
+    Public k3, L3, C3, Cg3, T3, H3 As Double
+    Public d, H, T, ep As Double
+    Public time As Double
+    Public retZ As Double
+    Public x As Double
+    Public retPos As Point
+    Public pt, Vector, Cpt As Point
+    Public Ipos As Point
+
+    Public Sub Newton(d As Double, T As Double)
+        Dim pi As Double = 2 * Math.PI
+        Const g As Double = 9.8
+
+        Dim L As Double
+
+        Dim E As Double = 10
+        Dim B As Double = 0.00001
+
+        Dim y As Double
+        Dim z As Double
+        Dim xx As Double
+        Dim ap As Integer = 100
+        Dim X1 As Double
+
+        ' X1 is k0·d built from the deep-water wavelength gT²/2π, since pi here holds 2π. For
+        ' example, T=10 s and d=10 m give X1≈0.403, kd≈0.681 and L≈92 m.
+        X1 = pi * d / (g * T * T / pi)
+
+        y = 0
+
+
+        ' Above 100, tanh is 1 to double precision, so kd equals X1 without iterating.
+        If X1 > ap Then
+            y = X1
+        ElseIf X1 < 1 Then
+            ' In shallow water kd² is about X1, so this is the starting guess.
+            z = Math.Sqrt(X1)
+
+            ' E starts at 10 so the loop runs at least once. A depth of 0 makes kd NaN.
+            Do While Math.Abs(E) > B
+                xx = Math.Sinh(z)
+                L = Math.Cosh(z) / xx
+                ' Newton step on z − X1·coth z = 0, with the local L holding coth z.
+                y = z - (z - X1 * L) / (1 + X1 * (L * L - 1))
+                E = 1 - y / z
+                z = y
+            Loop
+        Else
+            z = X1
+
+            Do While Math.Abs(E) > B
+                xx = Math.Sinh(z)
+                L = Math.Cosh(z) / xx
+                y = z - (z - X1 * L) / (1 + X1 * (L * L - 1))
+                E = 1 - y / z
+                z = y
+            Loop
+        End If
+
+        kd = y
+
+        ' Me is needed because the local L shadows the field.
+        Me.L = pi * d / kd
+        C = pi * d / T / kd
+        Dim s2kd = Math.Sinh(2 * kd)
+        Cg = C / 2 * (1 + 2 * kd / s2kd)
+        k = kd / d
+    End Sub
+
+    Sub Newton3(H As Double, T As Double, kd As Double, k As Double, c0 As Double)
+        Dim s2kd As Double = Math.Sinh(2 * kd)
+        Dim cosh4kd As Double = Math.Cosh(4 * kd)
+        Dim cosh As Double = Math.Cosh(kd)
+        Dim sinh As Double = Math.Sinh(kd)
+        Dim tanh As Double = Math.Tanh(kd)
+
+        Dim pi As Double = 2 * Math.PI
+        Dim a As Double = H / 2
+
+
+        Dim m1 As Double = (1 + 2 * kd / s2kd)
+        Dim m2 As Double = (5 * (8 * (cosh ^ 4) - 8 * (cosh ^ 2) + 9))
+        Dim m3 As Double = (6 * kd / s2kd) * ((8 * (cosh ^ 4)) + 16 * (cosh ^ 2) - 3)
+
+        C3 = Math.Sqrt((1 + ((k * a) ^ 2) * (cosh4kd + 8) / (cosh ^ 4)) * 9.8 / k * tanh)
+
+        Cg3 = c0 / 2 * (m1 + ((k * a) ^ 2) / 32 / (sinh ^ 4) * (m2 - m3))
+        k3 = k
+        L3 = 9.81 * T * T / pi * tanh * (1 + ((k * a) ^ 2) * (cosh4kd + 8) / 8 / (sinh ^ 4))
+        H3 = H * (1 + ((a) ^ 2) * (k ^ 2) * 3 / 16 * (8 * (cosh ^ 6) + 1) / (sinh ^ 6))
+    End Sub
+
+    Sub GetZ(H As Double, T As Double, time As Double, x As Integer, y As Integer, omega As Double, phase As Double, kd As Double, k As Double)
+        Dim a As Double = H / 2
+        Dim syy As Double = k * y
+        Dim sxx As Double = k * x
+        Dim sin As Double = 2 * Math.PI / T * time
+
+        ' omega sets the propagation direction in the x-y plane.
+        Dim The As Double = sxx * Math.Cos(omega) + syy * Math.Sin(omega) - sin + phase
+        Dim barA As Double = 1
+        Dim barB As Double = k * a / 2
+        Dim barC As Double = ((k * a / 2) ^ 2)
+        Dim tmp As Double = 0
+        Dim The1 As Double = 1 * The
+        Dim The2 As Double = 2 * The
+        Dim The3 As Double = 3 * The
+
+        Dim sinh As Double = Math.Sinh(kd)
+        Dim cosh As Double = Math.Cosh(kd)
+        Dim cosh2 As Double = Math.Cosh(2 * kd)
+        Dim m1 As Double = 1
+        Dim m2 As Double = cosh * (cosh2 + 2) / 2 / (sinh ^ 3)
+        Dim m3 As Double = 3 / 16 * (8 * (cosh ^ 6) + 1) / (sinh ^ 6)
+
+        tmp = 0
+        tmp += a * barA * m1 * Math.Cos(The1)
+        tmp += a * barB * m2 * Math.Cos(The2)
+        tmp += a * barC * m3 * Math.Cos(The3)
+
+        retZ = tmp
+    End Sub
+
+    Public Sub New()
+
+    End Sub
+End Class
