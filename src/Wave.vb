@@ -84,7 +84,7 @@ Public Class Wave
         Dim m2 As Double = (5 * (8 * (cosh ^ 4) - 8 * (cosh ^ 2) + 9))
         Dim m3 As Double = (6 * kd / s2kd) * ((8 * (cosh ^ 4)) + 16 * (cosh ^ 2) - 3)
 
-        C3 = Math.Sqrt((1 + ((k * a) ^ 2) * (cosh4kd + 8) / (cosh ^ 4)) * 9.8 / k * tanh)
+        C3 = Math.Sqrt((1 + ((k * a) ^ 2) * (cosh4kd + 8) / 8 / (sinh ^ 4)) * 9.8 / k * tanh)
 
         Cg3 = c0 / 2 * (m1 + ((k * a) ^ 2) / 32 / (sinh ^ 4) * (m2 - m3))
         k3 = k

@@ -37,6 +37,8 @@ Public Class WaveTests
         Assert.Equal(0.000001, w.H3, 9)
         w.Newton3(1, 10, w.kd, w.k, w.C)
         Assert.True(w.C3 > w.C AndAlso w.L3 > w.L * 9.81 / 9.8 AndAlso w.H3 > 1)
+        ' C3 and L3 share one correction: (C3 / C)^2 = L3 / L, g aside.
+        Assert.Equal(w.L3 / (w.L * 9.81 / 9.8), (w.C3 / w.C) ^ 2, 6)
     End Sub
 
     <Fact>
