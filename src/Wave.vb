@@ -10,60 +10,56 @@ Public Class Wave
     Public Ipos As Point
 
     Public Sub Newton(d As Double, T As Double)
-        Dim pi As Double = 2 * Math.PI
+        Dim twoPi As Double = 2 * Math.PI
         Const g As Double = 9.8
 
-        Dim L As Double
+        Dim coth As Double
 
-        Dim E As Double = 10
-        Dim B As Double = 0.00001
+        Dim change As Double = 10
+        Dim tolerance As Double = 0.00001
 
         Dim y As Double
         Dim z As Double
-        Dim xx As Double
-        Dim ap As Integer = 100
-        Dim X1 As Double
+        Dim deepLimit As Integer = 100
+        Dim k0d As Double
 
-        ' X1 is k0·d built from the deep-water wavelength gT²/2π, since pi here holds 2π. For
-        ' example, T=10 s and d=10 m give X1≈0.403, kd≈0.681 and L≈92 m.
-        X1 = pi * d / (g * T * T / pi)
+        ' k0d is k0·d built from the deep-water wavelength gT²/2π. For
+        ' example, T=10 s and d=10 m give k0d≈0.403, kd≈0.681 and L≈92 m.
+        k0d = twoPi * d / (g * T * T / twoPi)
 
         y = 0
 
 
-        ' Above 100, tanh is 1 to double precision, so kd equals X1 without iterating.
-        If X1 > ap Then
-            y = X1
-        ElseIf X1 < 1 Then
-            ' In shallow water kd² is about X1, so this is the starting guess.
-            z = Math.Sqrt(X1)
+        ' Above 100, tanh is 1 to double precision, so kd equals k0d without iterating.
+        If k0d > deepLimit Then
+            y = k0d
+        ElseIf k0d < 1 Then
+            ' In shallow water kd² is about k0d, so this is the starting guess.
+            z = Math.Sqrt(k0d)
 
-            ' E starts at 10 so the loop runs at least once. A depth of 0 makes kd NaN.
-            Do While Math.Abs(E) > B
-                xx = Math.Sinh(z)
-                L = Math.Cosh(z) / xx
-                ' Newton step on z − X1·coth z = 0, with the local L holding coth z.
-                y = z - (z - X1 * L) / (1 + X1 * (L * L - 1))
-                E = 1 - y / z
+            ' change starts at 10 so the loop runs at least once. A depth of 0 makes kd NaN.
+            Do While Math.Abs(change) > tolerance
+                coth = Math.Cosh(z) / Math.Sinh(z)
+                ' Newton step on z − k0d·coth z = 0.
+                y = z - (z - k0d * coth) / (1 + k0d * (coth * coth - 1))
+                change = 1 - y / z
                 z = y
             Loop
         Else
-            z = X1
+            z = k0d
 
-            Do While Math.Abs(E) > B
-                xx = Math.Sinh(z)
-                L = Math.Cosh(z) / xx
-                y = z - (z - X1 * L) / (1 + X1 * (L * L - 1))
-                E = 1 - y / z
+            Do While Math.Abs(change) > tolerance
+                coth = Math.Cosh(z) / Math.Sinh(z)
+                y = z - (z - k0d * coth) / (1 + k0d * (coth * coth - 1))
+                change = 1 - y / z
                 z = y
             Loop
         End If
 
         kd = y
 
-        ' Me is needed because the local L shadows the field.
-        Me.L = pi * d / kd
-        C = pi * d / T / kd
+        L = twoPi * d / kd
+        C = twoPi * d / T / kd
         Dim s2kd = Math.Sinh(2 * kd)
         Cg = C / 2 * (1 + 2 * kd / s2kd)
         k = kd / d

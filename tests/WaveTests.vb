@@ -13,7 +13,7 @@ Public Class WaveTests
         Assert.InRange(w.Cg, w.C / 2, w.C)
     End Sub
 
-    ' X1 = 0.40, 8.06 and 112.8: the three branches of Newton.
+    ' k0d = 0.40, 8.06 and 112.8: the three branches of Newton.
     <Theory>
     <InlineData(10, 10)>
     <InlineData(200, 10)>
@@ -21,8 +21,8 @@ Public Class WaveTests
     Public Sub NewtonSolvesTheDispersionRelation(d As Double, T As Double)
         Dim w As New Wave()
         w.Newton(d, T)
-        Dim X1 As Double = (2 * Math.PI / T) ^ 2 * d / 9.8
-        Assert.Equal(1, w.kd * Math.Tanh(w.kd) / X1, 6)
+        Dim k0d As Double = (2 * Math.PI / T) ^ 2 * d / 9.8
+        Assert.Equal(1, w.kd * Math.Tanh(w.kd) / k0d, 6)
     End Sub
 
     <Fact>
