@@ -72,7 +72,7 @@ Public Class Wave
         Dim sinh As Double = Math.Sinh(kd)
         Dim tanh As Double = Math.Tanh(kd)
 
-        Dim pi As Double = 2 * Math.PI
+        Dim twoPi As Double = 2 * Math.PI
         Dim a As Double = H / 2
 
 
@@ -84,7 +84,7 @@ Public Class Wave
 
         Cg3 = c0 / 2 * (m1 + ((k * a) ^ 2) / 32 / (sinh ^ 4) * (m2 - m3))
         k3 = k
-        L3 = 9.81 * T * T / pi * tanh * (1 + ((k * a) ^ 2) * (cosh4kd + 8) / 8 / (sinh ^ 4))
+        L3 = 9.81 * T * T / twoPi * tanh * (1 + ((k * a) ^ 2) * (cosh4kd + 8) / 8 / (sinh ^ 4))
         H3 = H * (1 + ((a) ^ 2) * (k ^ 2) * 3 / 16 * (8 * (cosh ^ 6) + 1) / (sinh ^ 6))
     End Sub
 
