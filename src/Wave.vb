@@ -90,19 +90,16 @@ Public Class Wave
 
     Sub GetZ(H As Double, T As Double, time As Double, x As Integer, y As Integer, omega As Double, phase As Double, kd As Double, k As Double)
         Dim a As Double = H / 2
-        Dim syy As Double = k * y
-        Dim sxx As Double = k * x
-        Dim sin As Double = 2 * Math.PI / T * time
+        Dim ky As Double = k * y
+        Dim kx As Double = k * x
+        Dim sigmaT As Double = 2 * Math.PI / T * time
 
         ' omega sets the propagation direction in the x-y plane.
-        Dim The As Double = sxx * Math.Cos(omega) + syy * Math.Sin(omega) - sin + phase
+        Dim theta As Double = kx * Math.Cos(omega) + ky * Math.Sin(omega) - sigmaT + phase
         Dim barA As Double = 1
         Dim barB As Double = k * a / 2
         Dim barC As Double = ((k * a / 2) ^ 2)
-        Dim tmp As Double = 0
-        Dim The1 As Double = 1 * The
-        Dim The2 As Double = 2 * The
-        Dim The3 As Double = 3 * The
+        Dim eta As Double = 0
 
         Dim sinh As Double = Math.Sinh(kd)
         Dim cosh As Double = Math.Cosh(kd)
@@ -111,12 +108,11 @@ Public Class Wave
         Dim m2 As Double = cosh * (cosh2 + 2) / 2 / (sinh ^ 3)
         Dim m3 As Double = 3 / 16 * (8 * (cosh ^ 6) + 1) / (sinh ^ 6)
 
-        tmp = 0
-        tmp += a * barA * m1 * Math.Cos(The1)
-        tmp += a * barB * m2 * Math.Cos(The2)
-        tmp += a * barC * m3 * Math.Cos(The3)
+        eta += a * barA * m1 * Math.Cos(theta)
+        eta += a * barB * m2 * Math.Cos(2 * theta)
+        eta += a * barC * m3 * Math.Cos(3 * theta)
 
-        retZ = tmp
+        retZ = eta
     End Sub
 
     Public Sub New()
